@@ -57,7 +57,7 @@ Public MustInherit Class WindowTest
                 If CType(f.GetType().GetField("msgbox_buttons", Hidden).GetValue(f), MessageBoxButtons) = MessageBoxButtons.YesNo Then
                     answer = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.No)
                 End If
-                f.GetType().GetMethod(answer.ToString() & "Click", Hidden).Invoke(f, {f, EventArgs.Empty})
+                f.GetType().GetMethod(answer.ToString() & "Click", Hidden Or BindingFlags.IgnoreCase).Invoke(f, {f, EventArgs.Empty})
             End If
         Next
     End Sub
@@ -82,6 +82,7 @@ Public MustInherit Class WindowTest
         Form = New Form1()
         Form.Show()
         WaitFor(Function() Form.AxWebBrowser1.LocationURL <> "")
+        Messages.Clear()
         Return Form
     End Function
 
