@@ -65,7 +65,7 @@ Public MustInherit Class WindowTest
     Protected Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 30)
         Dim limit As DateTime = DateTime.Now.AddSeconds(seconds)
         Do Until condition()
-            If DateTime.Now > limit Then Throw New TimeoutException("messages: " & String.Join(" | ", Messages))
+            If DateTime.Now > limit Then Throw New TimeoutException("messages: " & String.Join(" | ", Messages) & " at " & If(Form Is Nothing, "", Form.AxWebBrowser1.LocationURL) & " after " & String.Join(" | ", Site.Log.Skip(Site.Log.Count - 6)))
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         Loop

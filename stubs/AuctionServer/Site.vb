@@ -113,7 +113,8 @@ Public Class Site
         Dim q As Dictionary(Of String, String) = Parse(url.Query)
         If req.HttpMethod = "POST" Then
             Using r As New IO.StreamReader(req.InputStream, Text.Encoding.UTF8)
-                For Each kv As KeyValuePair(Of String, String) In Parse(r.ReadToEnd())
+                Dim body As String = r.ReadToEnd()
+                For Each kv As KeyValuePair(Of String, String) In Parse(body)
                     q(kv.Key) = kv.Value
                 Next
             End Using

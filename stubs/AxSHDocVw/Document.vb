@@ -6,6 +6,7 @@ Imports HtmlAgilityPack
 Public Class HtmlDocumentObject
     Private ReadOnly Browser As AxWebBrowser
     Private ReadOnly Page As HtmlDocument
+    Private Forms_ As List(Of HtmlFormObject)
 
     Shared Sub New()
         ' Keep form fields inside their form.
@@ -33,7 +34,8 @@ Public Class HtmlDocumentObject
     ''' <summary>The page's forms, counted from 0 as IE does.</summary>
     Public ReadOnly Property forms(ByVal index As Integer) As HtmlFormObject
         Get
-            Return New HtmlFormObject(Browser, Page.DocumentNode.Descendants("form").ElementAt(index))
+            If Forms_ Is Nothing Then Forms_ = Page.DocumentNode.Descendants("form").Select(Function(f) New HtmlFormObject(Browser, f)).ToList()
+            Return Forms_(index)
         End Get
     End Property
 End Class
