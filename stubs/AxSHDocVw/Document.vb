@@ -49,7 +49,9 @@ Public Class HtmlElementObject
 
     Public ReadOnly Property InnerHTML As String
         Get
-            Return Node.InnerHtml
+            ' As the server sent it: the parser would rewrite the tags in lower case.
+            If Node.NodeType = HtmlNodeType.Document Then Return Node.OwnerDocument.Text
+            Return Node.OwnerDocument.Text.Substring(Node.InnerStartIndex, Node.InnerLength)
         End Get
     End Property
 
