@@ -87,10 +87,10 @@ Public MustInherit Class WindowTest
     End Function
 
     ''' <summary>Waits until the site has been asked for a page like the pattern.</summary>
-    Protected Sub WaitForRequest(ByVal pattern As String)
+    Protected Sub WaitForRequest(ByVal pattern As String, Optional ByVal after As Integer = 0)
         WaitFor(Function()
                     SyncLock Site.Log
-                        Return Site.Log.Any(Function(l) l Like pattern)
+                        Return Site.Log.Skip(after).Any(Function(l) l Like pattern)
                     End SyncLock
                 End Function)
     End Sub
