@@ -83,4 +83,19 @@ Public Class ReserveTests
         Assert.Equal("オークションが終了しているため、入札できません。", Messages.Last())
         Assert.True(Form.Button6.Enabled)
     End Sub
+
+    <Fact>
+    Public Sub AReservationTooLateOrNotReadyAtTheBidTimeIsReported()
+        Open()
+        Form.UserId.Text = "buyer1"
+        Form.Passwd.Text = "secret1"
+        Reserve(AddAuction(20), "1500", "30")
+        WaitFor(Function() Messages.Count = 1, 5)
+        Assert.Equal("残り時間が入札時刻を過ぎています。", Messages(0))
+        Assert.True(Form.Button6.Enabled)
+
+        Reserve(AddAuction(9), "1500", "5")
+        WaitFor(Function() Messages.Count = 2, 10)
+        Assert.StartsWith("入札準備が出来ていません。", Messages(1))
+    End Sub
 End Class

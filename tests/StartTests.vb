@@ -84,4 +84,19 @@ Public Class StartTests
         Assert.Equal(New Drawing.Rectangle(31, 42, 900, 600), Form.Bounds)
         Assert.Equal("札オークション2.40", Form.Text)
     End Sub
+
+    <Fact>
+    Public Sub AnUnreadableSettingFileIsDeletedAndTheProgramRestarts()
+        Dim settings As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "setting.ini")
+        IO.File.WriteAllText(settings, "[UserID]=buyer1")
+        Dim p As Process = Run("")
+        Try
+            Answer("エラー")
+            Answer("右クリックメニューの追加")
+            Assert.False(IO.File.Exists(settings))
+            Assert.True(p.WaitForExit(5000))
+        Finally
+            Process.Start("pkill", "-f ShunAuc.exe").WaitForExit()
+        End Try
+    End Sub
 End Class
