@@ -133,9 +133,9 @@ Public Class Site
             status = 302 : location = q("link") : html = ""
         ElseIf host = "www.seltavan.example" AndAlso path.StartsWith("/software/shunsatsu/portal/") Then
             html = Page("瞬札オークション ポータル", "<h1>瞬札オークション ポータル</h1>" & vbLf &
-                "<p>バージョン " & H(If(q.ContainsKey("version"), q("version"), "")) & "</p>" &
-                If(q.ContainsKey("install"), "<p>インストールありがとうございます。</p>", "") &
-                If(q.ContainsKey("aid"), "<p>前回のオークション: <a href=""http://page.auctions.yahoo.co.jp/jp/auction/" & H(q("aid")) & """>" & H(q("aid")) & "</a></p>", "") &
+                "<p>バージョン " & H(If(q.ContainsKey("version"), q("version"), "")) & "</p>" & vbLf &
+                If(q.ContainsKey("install"), "<p>インストールありがとうございます。</p>" & vbLf, "") &
+                If(q.ContainsKey("aid"), "<p>前回のオークション: <a href=""http://page.auctions.yahoo.co.jp/jp/auction/" & H(q("aid")) & """>" & H(q("aid")) & "</a></p>" & vbLf, "") &
                 "<ul>" & String.Concat(Auctions.Values.Select(Function(x) "<li><a href=""http://page.auctions.yahoo.co.jp/jp/auction/" & x.Id & """ target=""_blank"">" & H(x.Title) & "</a></li>" & vbLf)) & "</ul>")
         ElseIf host = "auctions.yahoo.co.jp" AndAlso (path = "/" Or path = "/jp/0-all.html") Then
             html = Page("Yahoo!オークション", If(account Is Nothing,

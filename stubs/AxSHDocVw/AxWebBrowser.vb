@@ -31,7 +31,7 @@ Public Class AxWebBrowser
     Private ReadOnly History As New List(Of String)
     Private HistoryIndex As Integer = -1
     Private Anchors As New List(Of HtmlNode)
-    Private ReadOnly Info As New Label With {.Dock = DockStyle.Top, .Height = 16}
+    Private ReadOnly Info As New Label With {.Dock = DockStyle.Top, .Height = 16, .UseMnemonic = False}
     Private ReadOnly View As New TextBox With {.Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Vertical, .Dock = DockStyle.Fill}
     Private WithEvents Links As New ListBox With {.Dock = DockStyle.Bottom, .Height = 80}
     Private Dlcontrol As Integer
