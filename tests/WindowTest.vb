@@ -34,6 +34,11 @@ Public MustInherit Class WindowTest
     End Function
 
     Protected Sub New()
+        Clean()
+    End Sub
+
+    ' Removes the files that Form1 writes beside the program.
+    Private Shared Sub Clean()
         For Each f As String In {"setting.ini", "gettime.ini", "IEMenu.htm"}
             IO.File.Delete(IO.Path.Combine(Application.StartupPath, f))
         Next
@@ -113,5 +118,6 @@ Public MustInherit Class WindowTest
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             f.Dispose()
         Next
+        Clean()
     End Sub
 End Class
