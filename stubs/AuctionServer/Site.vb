@@ -156,14 +156,11 @@ Public Class Site
                     Logins(token) = New KeyValuePair(Of String, Boolean)(user, True)
                     ctx.Response.AppendHeader("Set-Cookie", "Y=" & token & "; Domain=.yahoo.co.jp; Path=/")
                     status = 302 : location = done
+                Else
+                    err = "<p>IDまたはパスワードが正しくありません。</p>"
                 End If
-                err = "<p>IDまたはパスワードが正しくありません。</p>"
             End If
-            html = Page("ログイン - Yahoo! JAPAN", err & "<form method=""post"" action=""https://login.yahoo.co.jp/config/login?.src=auc""><fieldset><LEGEND>ログインフォーム</LEGEND>" & vbLf &
-                "<input type=""hidden"" name="".done"" value=""" & H(done) & """>" & vbLf &
-                "ユーザーID <input type=""text"" name=""username"" value=""" & H(login.Key) & """><br>" & vbLf &
-                "パスワード <input type=""password"" name=""passwd""><br>" & vbLf &
-                "<input type=""submit"" value=""ログイン""></fieldset></form>")
+            html = LoginPage(err, done, login.Key)
         ElseIf m.Success AndAlso path.StartsWith("/jp/auction/") Then
             Auctions.TryGetValue(path.Substring(12), a)
             If a Is Nothing Then
@@ -237,12 +234,18 @@ Public Class Site
         res.Close()
     End Sub
 
+    ' The login form, its ID filled in with the account that the cookie remembers.
+    Private Shared Function LoginPage(ByVal err As String, ByVal done As String, ByVal user As String) As String
+        Return Page("ログイン - Yahoo! JAPAN", err & "<form method=""post"" action=""https://login.yahoo.co.jp/config/login?.src=auc""><fieldset><LEGEND>ログインフォーム</LEGEND>" & vbLf &
+            "<input type=""hidden"" name="".done"" value=""" & H(done) & """>" & vbLf &
+            "ユーザーID <input type=""text"" name=""username"" value=""" & H(user) & """><br>" & vbLf &
+            "パスワード <input type=""password"" name=""passwd""><br>" & vbLf &
+            "<input type=""submit"" value=""ログイン""></fieldset></form>")
+    End Function
+
     ' The watch list and the bidding list, as rows inside the LISTING block.
     Private Function MyStatus(ByVal account As String, ByVal kind As String) As String
-        If account Is Nothing Then
-            Return Page("ログイン - Yahoo! JAPAN", "<form method=""post"" action=""https://login.yahoo.co.jp/config/login?.src=auc""><fieldset><LEGEND>ログインフォーム</LEGEND>" &
-                "ユーザーID <input type=""text"" name=""username""> パスワード <input type=""password"" name=""passwd""></fieldset></form>")
-        End If
+        If account Is Nothing Then Return LoginPage("", "http://auctions.yahoo.co.jp/", Nothing)
         Dim watch As Boolean = kind = "watchlist"
         Dim ids As IEnumerable(Of String) = If(watch, If(Watches.ContainsKey(account), Watches(account), New List(Of String)),
             Auctions.Values.Where(Function(x) x.Bidders.Contains(account)).Select(Function(x) x.Id))

@@ -127,13 +127,14 @@ Public Class AxWebBrowser
         RaiseEvent DocumentComplete(Me, New DWebBrowserEvents2_DocumentCompleteEvent(Ocx, final))
     End Sub
 
-    Friend Function Resolve(ByVal url As String) As String
-        If LocationURL = "" OrElse url Like "http*://*" Then Return url
-        Return New Uri(New Uri(LocationURL), url).AbsoluteUri
+    ' An address as written on the page at base, made absolute.
+    Friend Shared Function Resolve(ByVal base As String, ByVal url As String) As String
+        If base = "" OrElse url Like "http*://*" Then Return url
+        Return New Uri(New Uri(base), url).AbsoluteUri
     End Function
 
     Private Function Href(ByVal a As HtmlNode) As String
-        Return Resolve(HtmlEntity.DeEntitize(a.GetAttributeValue("href", "")))
+        Return Resolve(LocationURL, HtmlEntity.DeEntitize(a.GetAttributeValue("href", "")))
     End Function
 
     ' There is no TLS here: an https address is fetched as http through the same proxy, and the
@@ -163,7 +164,7 @@ Public Class AxWebBrowser
                 Using res
                     Dim location As String = res.Headers("Location")
                     If CInt(res.StatusCode) \ 100 = 3 AndAlso location IsNot Nothing Then
-                        url = If(location Like "http*://*", location, New Uri(New Uri(url), location).AbsoluteUri)
+                        url = Resolve(url, location)
                         post = Nothing
                         Continue For
                     End If

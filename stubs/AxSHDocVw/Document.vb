@@ -87,7 +87,7 @@ Public Class HtmlFormObject
     ''' <summary>Sends the fields by the form's method to its action, as a navigation.</summary>
     Public Sub submit()
         Dim data As String = String.Join("&", Fields.Where(Function(f) f.Sent).Select(Function(f) Uri.EscapeDataString(f.Name) & "=" & Uri.EscapeDataString(CStr(f.value))))
-        Dim target As String = Browser.Resolve(If(action = "", Browser.LocationURL, action))
+        Dim target As String = AxWebBrowser.Resolve(Browser.LocationURL, If(action = "", Browser.LocationURL, action))
         If Node.GetAttributeValue("method", "get").ToLower() = "post" Then
             Browser.Go(target, data, -1)
         Else
