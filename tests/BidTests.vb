@@ -3,6 +3,13 @@ Imports 瞬札オークション
 Public Class BidTests
     Inherits WindowTest
 
+    ' Answers yes to the confirmation and waits until the site has the account's bid.
+    Private Sub BidNow(ByVal a As AuctionServer.Auction, ByVal user As String, Optional ByVal seconds As Integer = 30)
+        Answers.Enqueue(DialogResult.Yes)
+        Form.Button8.PerformClick()
+        WaitFor(Function() a.HighBidder = user, seconds)
+    End Sub
+
     <Fact>
     Public Sub LoginLogsOutThenLogsInAndTheSiteGreetsTheAccount()
         Open()
@@ -18,9 +25,7 @@ Public Class BidTests
         LogIn("buyer1", "secret1")
         LoadAuction(a.Id)
         Form.MaxMoney.Text = "+150"
-        Answers.Enqueue(DialogResult.Yes)
-        Form.Button8.PerformClick()
-        WaitFor(Function() a.HighBidder = "buyer1")
+        BidNow(a, "buyer1")
         Assert.Equal(1150, a.Price)
         Assert.Equal("入札完了", Form.Times.Text)
         Assert.Equal(" 入札完了", Form.StatusBarPanel2.Text)
@@ -36,9 +41,7 @@ Public Class BidTests
         Form.Quan.SelectedIndex = 2
         Form.Quanchk.Checked = True
         Form.MaxMoney.Text = "400"
-        Answers.Enqueue(DialogResult.Yes)
-        Form.Button8.PerformClick()
-        WaitFor(Function() a.HighBidder = "buyer1")
+        BidNow(a, "buyer1")
         Assert.Equal({400, 3}, {a.Price, a.BidQuantity})
         Assert.True(a.PartialWin)
     End Sub
@@ -54,9 +57,7 @@ Public Class BidTests
         WaitFor(Function() Form.AxWebBrowser1.LocationURL.Contains("logout=1"))
         Dim before As Integer = Site.Log.Count
         Form.MaxMoney.Text = "1200"
-        Answers.Enqueue(DialogResult.Yes)
-        Form.Button8.PerformClick()
-        WaitFor(Function() a.HighBidder = "buyer2", 40)
+        BidNow(a, "buyer2", 40)
         Assert.Equal(1200, a.Price)
         Assert.Contains(Site.Log.Skip(before), Function(l) l Like "POST http://login.yahoo.co.jp/config/login*")
     End Sub
