@@ -94,7 +94,8 @@ Public Class Site
     End Function
 
     Private Shared Function Page(ByVal title As String, ByVal body As String) As String
-        Return "<html><head><meta charset=""utf-8""><title>" & H(title) & "</title></head><body>" & vbLf & body & vbLf & "</body></html>"
+        Return "<html><head><meta charset=""utf-8""><title>" & H(title) & "</title></head><body>" & vbLf & body & vbLf &
+            "<iframe src=""http://share.example/button.html""></iframe></body></html>"
     End Function
 
     Private Shared Function AuctionUrl(ByVal a As Auction) As String

@@ -2,7 +2,7 @@
 ' can't be had here (no COM, no Windows). It fetches pages through WebRequest (under Mono the
 ' proxy named in http_proxy), shows their text and links, and answers the late-bound calls that
 ' the program makes on IE's document and forms and the OLE interfaces it casts to. It runs no
-' scripts and loads no images.
+' scripts and loads no images; a page's frames are fetched only to raise their DocumentComplete.
 Imports System.ComponentModel
 Imports System.Dynamic
 Imports System.Net
@@ -124,6 +124,12 @@ Public Class AxWebBrowser
         Next
         RaiseEvent CommandStateChange(Me, New DWebBrowserEvents2_CommandStateChangeEvent(2, HistoryIndex > 0))
         RaiseEvent CommandStateChange(Me, New DWebBrowserEvents2_CommandStateChangeEvent(1, HistoryIndex < History.Count - 1))
+        ' Each frame is loaded and completes first, with its own browser object as pDisp, as in IE.
+        For Each frame As HtmlNode In page.DocumentNode.Descendants("iframe").ToList()
+            Dim frameUrl As String = Resolve(final, HtmlEntity.DeEntitize(frame.GetAttributeValue("src", "")))
+            Fetch(frameUrl, Nothing, frameUrl)
+            RaiseEvent DocumentComplete(Me, New DWebBrowserEvents2_DocumentCompleteEvent(New Object(), frameUrl))
+        Next
         RaiseEvent DocumentComplete(Me, New DWebBrowserEvents2_DocumentCompleteEvent(Ocx, final))
     End Sub
 
