@@ -38,6 +38,7 @@ Public Class Form1
     End Sub
 
     Private Sub AxWebBrowser1_DocumentComplete(ByVal sender As Object, ByVal e As AxSHDocVw.DWebBrowserEvents2_DocumentCompleteEvent) Handles AxWebBrowser1.DocumentComplete
+        If Not (e.pDisp Is AxWebBrowser1.GetOcx()) Then Exit Sub
         If (e.uRL = "about:blank") Or _
             Not (e.uRL.ToString.IndexOf("facebook.com") = -1) Or _
             Not (e.uRL.ToString.IndexOf("javascript:") = -1) Or _

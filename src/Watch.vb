@@ -54,6 +54,7 @@ Public Class Watch
         ' DocumentComplete fires for every frame, ad and script load, so only the main account
         ' page gets parsed here.
         If _
+            Not (e.pDisp Is AxWebBrowser1.GetOcx()) Or _
             e.uRL = "about:blank" Or _
             e.uRL.ToString.IndexOf("facebook.com") <> -1 Or _
             e.uRL.ToString.IndexOf("javascript:") <> -1 Or _
