@@ -26,10 +26,10 @@ Public Class ExWebBrowser
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         ' This message comes when a click activates the window. The button state is read here
-        ' with GetAsyncKeyState, and MousePosition gives screen coordinates.
+        ' with GetAsyncKeyState, and MousePosition is turned into client coordinates.
         If m.Msg = &H21 Then 'MouseActivate Window Message
-            Dim X As Integer = MousePosition.X
-            Dim Y As Integer = MousePosition.Y
+            Dim X As Integer = PointToClient(MousePosition).X
+            Dim Y As Integer = PointToClient(MousePosition).Y
             ' Any nonzero Short counts as pressed. If several buttons are down, each one
             ' raises its own click.
             If GetAsyncKeyState(VirtualKeyCodes.VK_LBUTTON) Then
@@ -103,14 +103,14 @@ End Class
 
     ''' <summary>
     ''' ScriptOn gives SILENT Or DLIMAGES = &amp;H40000000 Or &amp;H10 = &amp;H40000010.
-    ''' ScriptOff gives SILENT Or NO_SCRIPTS = &amp;H40000080, with no DLIMAGES.
+    ''' ScriptOff gives SILENT Or NO_SCRIPTS Or DLIMAGES = &amp;H40000090.
     ''' </summary>
     <System.Runtime.InteropServices.DispId(DISPID_AMBIENT_DLCONTROL)> _
     Public Function DispidAmbientDlcontrol() As Integer
         If ScriptEnable = True Then
             Return DLCTL.SILENT Or DLCTL.DLIMAGES
         Else
-            Return DLCTL.SILENT Or DLCTL.NO_SCRIPTS
+            Return DLCTL.SILENT Or DLCTL.NO_SCRIPTS Or DLCTL.DLIMAGES
         End If
     End Function
 

@@ -34,7 +34,7 @@ Public Class ReserveTests
 
         WaitFor(Function() Form.StatusBarPanel1.Text = "入札準備完了", 100)
         WaitFor(Function() Form.AxWebBrowser1.LocationURL Like "http://page4.auctions.yahoo.co.jp/jp/show/bid_preview*")
-        Assert.Equal(&H40000080, Form.AxWebBrowser1.DownloadControl)
+        Assert.Equal(&H40000090, Form.AxWebBrowser1.DownloadControl)
         Assert.Equal("", a.HighBidder)
         WaitFor(Function() Messages.Contains("入札を実行しました。"), 40)
         Assert.Equal({"buyer1", "2100"}, {a.HighBidder, a.Price.ToString()})
