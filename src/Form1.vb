@@ -562,7 +562,8 @@ ExitThis:
                 Print(FNum, "オークションの残り時間をブラウザ方式で取得します。")
             Catch
                 FileClose(FNum)
-                End
+                Me.Close()
+                Exit Function
             Finally
                 FileClose(FNum)
             End Try
@@ -783,6 +784,7 @@ ExitThis:
             JSfile.Close()
         Catch e As Exception
             MessageBox.Show("右クリックメニューへの追加に失敗しました。", "ファイル書き込みエラー")
+            Exit Sub
         End Try
         'レジストリ書き込み
         Try
@@ -794,6 +796,7 @@ ExitThis:
             key.Close()
         Catch e As Exception
             MessageBox.Show("右クリックメニューへの追加に失敗しました。", "レジストリ書き込みエラー")
+            Exit Sub
         End Try
         MessageBox.Show("IEの右クリックメニューへリンクを追加しました。", "登録成功")
     End Sub
