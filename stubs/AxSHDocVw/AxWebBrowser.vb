@@ -126,7 +126,7 @@ Public Class AxWebBrowser
         RaiseEvent CommandStateChange(Me, New DWebBrowserEvents2_CommandStateChangeEvent(1, HistoryIndex < History.Count - 1))
         ' Each frame is loaded and completes first, with its own browser object as pDisp, as in IE.
         For Each frame As HtmlNode In page.DocumentNode.Descendants("iframe").ToList()
-            Dim frameUrl As String = Resolve(final, HtmlEntity.DeEntitize(frame.GetAttributeValue("src", "")))
+            Dim frameUrl As String = Href(frame, "src")
             Fetch(frameUrl, Nothing, frameUrl)
             RaiseEvent DocumentComplete(Me, New DWebBrowserEvents2_DocumentCompleteEvent(New Object(), frameUrl))
         Next
@@ -139,8 +139,8 @@ Public Class AxWebBrowser
         Return New Uri(New Uri(base), url).AbsoluteUri
     End Function
 
-    Private Function Href(ByVal a As HtmlNode) As String
-        Return Resolve(LocationURL, HtmlEntity.DeEntitize(a.GetAttributeValue("href", "")))
+    Private Function Href(ByVal a As HtmlNode, Optional ByVal attribute As String = "href") As String
+        Return Resolve(LocationURL, HtmlEntity.DeEntitize(a.GetAttributeValue(attribute, "")))
     End Function
 
     ' There is no TLS here: an https address is fetched as http through the same proxy, and the
