@@ -17,8 +17,8 @@ Public Class Form1
     Private LastSec As Integer
     Private LastTimes(4) As Integer
     Private GetTime As String = "Socket"
-    Private CashTime As Integer = Int32.MaxValue
-    Private CashTime2 As Integer = Int32.MaxValue
+    Private CacheTime As Integer = Int32.MaxValue
+    Private CacheTime2 As Integer = Int32.MaxValue
     Private epoch As New Date(1970, 1, 1, 0, 0, 0, 0)
 
     Public Sub New()
@@ -584,7 +584,7 @@ ExitThis:
         Catch A As Exception
             StatusBarPanel1.Text = "残り時間取得エラー1"
         End Try
-        If CashTime2 = LastSec Then
+        If CacheTime2 = LastSec Then
             Timer1.Enabled = False
             StatusBarPanel1.Text = "残り時間取得エラー2"
             MessageBox.Show("現在のブラウザの設定ではオークションの残り時間を正確に取得することが出来ません。" + vbCrLf + "インターネットオプションの設定を変更してください。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -596,8 +596,8 @@ ExitThis:
             End Try
             Application.Exit()
         Else
-            CashTime2 = CashTime
-            CashTime = LastSec
+            CacheTime2 = CacheTime
+            CacheTime = LastSec
         End If
         If LastSec > 0 Then
             Times.Text = LastSec.ToString & "秒"
