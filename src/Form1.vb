@@ -331,9 +331,9 @@ ExitThis:
             Exit Sub
         End Try
         Try
-            Dim NewBeforeTime As Integer
-            NewBeforeTime = Int32.Parse(MaxMoney.Text.Replace("+", "").Replace(",", ""))
-            If NewBeforeTime <= 0 Then
+            Dim NewMaxMoney As Integer
+            NewMaxMoney = Int32.Parse(MaxMoney.Text.Replace("+", "").Replace(",", ""))
+            If NewMaxMoney <= 0 Then
                 Cancel(2)
                 MessageBox.Show("入札金額には0より大きい数値を入力して下さい。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
