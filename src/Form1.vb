@@ -925,7 +925,7 @@ ByVal str As String, ByVal key As String) As String
         Else
             Dim j As Integer = 0
             For i = newSize To bytes.Length - 1
-                newBytes(j) = CByte(newBytes(j) Xor bytes(i))
+                newBytes(j) = newBytes(j) Xor bytes(i)
                 j += 1
                 If j >= newBytes.Length Then j = 0
             Next
