@@ -28,8 +28,9 @@ Public Class ExWebBrowser
         ' This message comes when a click activates the window. The button state is read here
         ' with GetAsyncKeyState, and MousePosition is turned into client coordinates.
         If m.Msg = &H21 Then 'MouseActivate Window Message
-            Dim X As Integer = PointToClient(MousePosition).X
-            Dim Y As Integer = PointToClient(MousePosition).Y
+            Dim Pos As Point = PointToClient(MousePosition)
+            Dim X As Integer = Pos.X
+            Dim Y As Integer = Pos.Y
             ' Any nonzero Short counts as pressed. If several buttons are down, each one
             ' raises its own click.
             If GetAsyncKeyState(VirtualKeyCodes.VK_LBUTTON) Then
